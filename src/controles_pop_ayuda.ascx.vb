@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports samm_web
 
 

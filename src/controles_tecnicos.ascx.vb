@@ -121,7 +121,7 @@ Partial Class controles_tecnicos
         ' Only top-level type 3 entries (id_programacion=0) count. They must start at or after the
         ' log end, and their order must not be in state CAN or CER. The earliest come first, up to
         ' the configured amount.
-        Dim dtt As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_programacion=0 and desde_fh>=" & capadatos.samm_datos.Idae.f_str_fechaBD_hora(fechaUltimoLog) _
+        Dim dtt As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_programacion=0 and desde_fh>=" & capadatos.samm_datos.Quavavan.f_str_fechaBD_hora(fechaUltimoLog) _
                                                                                        & " and [doc_documento_ot_id_estadoTipoDocumento] in(select id from doc_estadoTipoDocumento where active=1 and estadoTipoDocumento_codigo not in ('CAN','CER')) and id_tipoprogramacion=" & 3 & " and id_usuario=" & idUsuario, "desde_fh",
                                                                                        "top " & cantidadVencidos & "  id,[id_documento.ot] as ot,doc_documento_ot_prefijo as prefijo, doc_documento_ot_documento_numero as numero,desde_fh",
                                                                                                                f_str_empresaActual)
@@ -158,7 +158,7 @@ Partial Class controles_tecnicos
         ' of type 3. For example, 09:00 with 1 and 1.5 hours gives "09:00-11:30".
         Dim _should_desde_fh_extendida As DateTime = _prog.a_dat_desde_fh.AddHours(ort_programacion.f_dttort_programaciones("id_tipoprogramacion=3 and (id=" & p_int_idprogramacion & " or [id_programacion]=" & p_int_idprogramacion & ") ) group by (id ", "",
                                   " top 1 id ," &
-                                  "( select  sum(pro.duracion) from ort_programacion pro where(pro.id=" & p_int_idprogramacion & "or pro.id_programacion=" & p_int_idprogramacion & ") and pro.id_tipoProgramacion =3) as 'duracion'",
+                                  "( select  sum(pro.duracion) from ort_programacion pro where(pro.id=" & p_int_idprogramacion & " or pro.id_programacion=" & p_int_idprogramacion & ") and pro.id_tipoProgramacion =3) as 'duracion'",
                                                                               f_str_empresaActual).Rows(0).Item("duracion"))
         Dim texto As String = ""
         If preferencia.Contains("4") Or preferencia = "" Then

@@ -40,17 +40,17 @@ Public Class controles_visitas
 
         s_enlazarBus()
         ' The default range runs from one month back to three months ahead.
-        CType(fec_buscarDesde, fechaAvanzada).FechaSeleccionada = Today.AddMonths(-1)
+        CType(fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada = Today.AddMonths(-1)
         fec_buscarDesde.a_str_prefijo = "ff"
         fec_buscarHasta.a_str_prefijo = "ff"
-        CType(fec_buscarHasta, fechaAvanzada).FechaSeleccionada = Today.AddMonths(3)
+        CType(fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada = Today.AddMonths(3)
 
     End Sub
     Public Sub s_enlazarBus()
 
         ' The table must be set before s_enlazar loads each search control.
-        CType(bus_tipocontrato, busquedaAvanzada).a_str_tabla = "cnt_tipoContrato"
-        CType(bus_tercero, busquedaAvanzada).a_str_tabla = "ter_tercero"
+        CType(bus_tipocontrato, controles_busquedaAvanzada).a_str_tabla = "cnt_tipoContrato"
+        CType(bus_tercero, controles_busquedaAvanzada).a_str_tabla = "ter_tercero"
         bus_tipocontrato.s_enlazar()
         bus_tercero.s_enlazar()
 
@@ -304,11 +304,11 @@ Public Class controles_visitas
         End If
 
         ' Dates not after the minimum in this check count as no bound.
-        If CType(Me.fec_buscarDesde, fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarDesde, fechaAvanzada).FechaSeleccionada)
+        If CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada)
         End If
-        If CType(Me.fec_buscarHasta, fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarHasta, fechaAvanzada).FechaSeleccionada)
+        If CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada)
         End If
 
         dtt_temp = cnt_visitaFija.f_dttcnt_visitaFijas("[id_documento.ot]=0 " + p_str_filtroTab + str_filtroBusqueda, "", _
@@ -331,7 +331,7 @@ Public Class controles_visitas
                     ' With DateInterval.Weekday, DateDiff counts whole weeks, not days. Dates 20
                     ' days apart give 2 + 1 = 3, and the inclusive loop in f_dtt_acomodarFechas
                     ' then builds 4 windows.
-                    Dim lngFecha As Long = DateDiff(DateInterval.Weekday, dat_fechaFin, dat_fechaIni, FirstDayOfWeek.Sunday, _
+                    Dim lngFecha As Long = DateDiff(DateInterval.Weekday, dat_fechaFin, dat_fechaIni, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, _
                                                     FirstWeekOfYear.Jan1) + 1
 
                     dtt_temp = f_dtt_acomodarFechas(dat_fechaIni, dtv_temp, lngFecha, str_columna)

@@ -109,7 +109,7 @@ Partial Class controles_paginaInicio_inc_grafica
             If Page.IsPostBack Then
                 ' Assumes the naming container holds a tabs control with ID tbp; otherwise
                 ' FindControl returns Nothing and UniqueID throws.
-                If Page.Request.Params("__EVENTTARGET").Contains(DirectCast(NamingContainer.FindControl("tbp"), samm_controles.tabs).UniqueID) Then 'si es un postback lanzado por el tbp
+                If Page.Request.Params("__EVENTTARGET").Contains(DirectCast(NamingContainer.FindControl("tbp"), samm_controles.controles_general_tabsPersonalizados).UniqueID) Then 'si es un postback lanzado por el tbp
                     If Not Page.Request.Params("__EVENTTARGET").Contains(p_str_campo) Then
                         ScriptManager.RegisterStartupScript(Page, Page.GetType, a_str_anterior, " ", True)
                     End If 'elimina la anterior grafica si el click no fue en esta

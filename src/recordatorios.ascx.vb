@@ -151,9 +151,9 @@ Partial Class controles_paginaInicio_recordatorios
         grd_buscar.DataSource = ldtt_criterios
         grd_buscar.DataBind()
 
-        Dim lbus_busqueda As busquedaAvanzada
+        Dim lbus_busqueda As controles_busquedaAvanzada
         Dim llbl_campo As Label, llbl_codigo As Label
-        Dim lfec_campo As fechaAvanzada, lfec_campo1 As fechaAvanzada
+        Dim lfec_campo As controles_general_fechaAvanzada, lfec_campo1 As controles_general_fechaAvanzada
         Dim lhtr_fila As HtmlControls.HtmlTableRow
         Dim ltxt_numero As TextBox
         Dim llbl_atributo As Label
@@ -169,7 +169,7 @@ Partial Class controles_paginaInicio_recordatorios
             lhtr_fila = CType(lgrv_row.FindControl("tr_drop"), HtmlControls.HtmlTableRow)
             If lhtr_fila.Visible Then
                 llbl_codigo = CType(lgrv_row.FindControl("lbl_codigo"), Label)
-                lbus_busqueda = CType(lgrv_row.FindControl("bus_buscar"), busquedaAvanzada)
+                lbus_busqueda = CType(lgrv_row.FindControl("bus_buscar"), controles_busquedaAvanzada)
                 If llbl_atributo.Text = "1" Then
                     Me.f_dtt_opcionesAtributo(llbl_campo.Text, lbus_busqueda)
                 Else
@@ -180,13 +180,13 @@ Partial Class controles_paginaInicio_recordatorios
 
             lhtr_fila = CType(lgrv_row.FindControl("tr_fecha"), HtmlControls.HtmlTableRow)
             If lhtr_fila.Visible Then
-                lfec_campo = CType(lgrv_row.FindControl("fec_buscar"), fechaAvanzada)
+                lfec_campo = CType(lgrv_row.FindControl("fec_buscar"), controles_general_fechaAvanzada)
                 If llbl_atributo.Text = "1" Then
                     lfec_campo.a_str_prefijo = "ff"
                 Else
                     lfec_campo.a_str_prefijo = Right(llbl_campo.Text, 2)
                 End If
-                lfec_campo1 = CType(lgrv_row.FindControl("fec_buscar1"), fechaAvanzada)
+                lfec_campo1 = CType(lgrv_row.FindControl("fec_buscar1"), controles_general_fechaAvanzada)
                 If llbl_atributo.Text = "1" Then
                     lfec_campo1.a_str_prefijo = "ff"
                 Else
@@ -316,7 +316,7 @@ Partial Class controles_paginaInicio_recordatorios
             Return 1
         End If
     End Function
-    Public Function f_dtt_opcionesAtributo(ByVal p_str_atributo As String, ByRef p_bus As busquedaAvanzada) As DataTable
+    Public Function f_dtt_opcionesAtributo(ByVal p_str_atributo As String, ByRef p_bus As controles_busquedaAvanzada) As DataTable
         p_bus.a_str_tabla = "equ_opcionAtributo"
         p_bus.a_str_filtros = "cat_atributo_atributo='" & p_str_atributo & "'"
         p_bus.a_str_campo = "opcionAtributo"
@@ -324,7 +324,7 @@ Partial Class controles_paginaInicio_recordatorios
     End Function
     Public Function f_dtt_infoDrop(ByVal p_str_campo As String, _
                                     ByVal p_str_filtro As String, _
-                                    ByRef p_bus As busquedaAvanzada) As DataTable
+                                    ByRef p_bus As controles_busquedaAvanzada) As DataTable
         Dim ldtt_matriz As New DataTable
         Dim ls_columna As String
 
@@ -346,8 +346,8 @@ Partial Class controles_paginaInicio_recordatorios
     Private Function f_str_filtro(ByVal p_grd As GridView) As String
         Dim ls_filtro As String
 
-        Dim lbus_busqueda As busquedaAvanzada
-        Dim lfec_campo As fechaAvanzada
+        Dim lbus_busqueda As controles_busquedaAvanzada
+        Dim lfec_campo As controles_general_fechaAvanzada
         Dim llbl_campo As Label
         Dim lhtr_fila As HtmlControls.HtmlTableRow
         Dim ltxt_buscar As TextBox
@@ -405,7 +405,7 @@ Partial Class controles_paginaInicio_recordatorios
 
             lhtr_fila = CType(lgrv_row.FindControl("tr_drop"), HtmlControls.HtmlTableRow)
             If lhtr_fila.Visible Then
-                lbus_busqueda = CType(lgrv_row.FindControl("bus_buscar"), busquedaAvanzada)
+                lbus_busqueda = CType(lgrv_row.FindControl("bus_buscar"), controles_busquedaAvanzada)
                 If lbus_busqueda.ValorSeleccionado > 0 Then
                     If llbl_atributo.Text = "1" Then
                         Dim ls_idsDocumento As String
@@ -426,7 +426,7 @@ Partial Class controles_paginaInicio_recordatorios
 
             lhtr_fila = CType(lgrv_row.FindControl("tr_fecha"), HtmlControls.HtmlTableRow)
             If lhtr_fila.Visible Then
-                lfec_campo = CType(lgrv_row.FindControl("fec_buscar"), fechaAvanzada)
+                lfec_campo = CType(lgrv_row.FindControl("fec_buscar"), controles_general_fechaAvanzada)
                 If lfec_campo.FechaSeleccionada <> Nothing Then
                     If llbl_atributo.Text = "1" Then
                         Dim ls_idsDocumento As String
@@ -443,7 +443,7 @@ Partial Class controles_paginaInicio_recordatorios
                     End If
                 End If
 
-                lfec_campo = CType(lgrv_row.FindControl("fec_buscar1"), fechaAvanzada)
+                lfec_campo = CType(lgrv_row.FindControl("fec_buscar1"), controles_general_fechaAvanzada)
                 If lfec_campo.FechaSeleccionada <> Nothing Then
                     If llbl_atributo.Text = "1" Then
                         Dim ls_idsDocumento As String

@@ -1,0 +1,34 @@
+''' <summary>
+''' The home page: the blocks of the user's profile, each in its own naming container with its
+''' title (lbl_titulo) and the control ~/controles/paginaInicio/[nombreControl].ascx, made again on
+''' every request. Sign-in is not rebuilt here: a stand-in takes the user id from the query
+''' string (?usuario=N) into the session.
+''' </summary>
+Public Class paginaInicio
+    Inherits samm_web.FormularioASPX
+    Protected WithEvents plh_bloques As PlaceHolder
+
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        If Request.QueryString("usuario") <> "" Then
+            Session("usuario") = CInt(Request.QueryString("usuario"))
+            Session("preferencias") = Nothing
+        End If
+        MyBase.OnInit(e)
+        For Each dtr As DataRow In capadatos.samm_datos.seg_perfil_bloqueHome.f_dttseg_perfil_bloqueHomes("active = 1 and id_perfil = " & CInt(samm_web.web.f_str_rolActual), "orden",
+                                       "gui_bloquehome_nombreControl AS control, gui_bloquehome_bloqueHome AS titulo", samm_web.web.f_str_empresaActual).Rows
+            Dim pnl_bloque As New bloque With {.ID = "blq_" & dtr("control"), .CssClass = "bloque"}
+            pnl_bloque.Controls.Add(New Label With {.ID = "lbl_titulo", .Text = HttpUtility.HtmlEncode(dtr("titulo")), .CssClass = "tituloBloque"})
+            Dim pnl_cuerpo As New Panel With {.CssClass = "cuerpoBloque"}
+            Dim ctl_bloque As Control = LoadControl("~/controles/paginaInicio/" & dtr("control") & ".ascx")
+            ctl_bloque.ID = "ctl_bloque"
+            pnl_cuerpo.Controls.Add(ctl_bloque)
+            pnl_bloque.Controls.Add(pnl_cuerpo)
+            plh_bloques.Controls.Add(pnl_bloque)
+        Next
+    End Sub
+
+    Private Class bloque
+        Inherits Panel
+        Implements INamingContainer
+    End Class
+End Class
