@@ -20,8 +20,8 @@ Public Class controles_visitas
 
         End If
         ' Tabs are dynamic controls, so they are rebuilt on every request, including postbacks,
-        ' for their events to fire. This call also rebinds the grid to the overdue tab before any
-        ' tab or filter event runs.
+        ' for their events to fire. This call also rebinds the grid to the active tab (the overdue
+        ' tab on the first request) before any tab or filter event runs.
         s_enlazarTabs()
 
 
@@ -77,8 +77,8 @@ Public Class controles_visitas
         tbp.s_crearControlTab(lnk_btn_prox)
         ' Dropping the "lnk_" prefix turns the ID into "vencida|1", the same key as the command
         ' argument.
-        tbp.a_str_tabActivo = lnk_btn_vencida.ID.Substring(4, lnk_btn_vencida.ID.Length - 4)
-        s_seleccionTab(lnk_btn_vencida.CommandArgument)
+        If Not IsPostBack Then tbp.a_str_tabActivo = lnk_btn_vencida.ID.Substring(4, lnk_btn_vencida.ID.Length - 4)
+        s_seleccionTab(tbp.a_str_tabActivo)
 
 
     End Sub
@@ -141,14 +141,14 @@ Public Class controles_visitas
             If i = 0 Then
                 ' Only the date part is formatted, so this one-hour shift changes the label only
                 ' when the anchor's time is 23:00 or later.
-                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i), 1).ToString + " 23:59"
+                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i), 1).ToString + " 00:00"
             Else
-                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i)).ToString + " 23:59"
+                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i)).ToString + " 00:00"
             End If
 
             str_fechaArriba = f_dat_fecha(dat_domingoAnterior, (0 - i) - 1) + " 00:00"
 
-            ' The label is fixed-width, "MM/dd/yyyy 23:59 - MM/dd/yyyy 00:00": the upper date sits
+            ' The label is fixed-width, "MM/dd/yyyy 00:00 - MM/dd/yyyy 00:00": the upper date sits
             ' at offsets 0-15 and the lower date starts at offset 19. The substring offsets used
             ' for filtro here and in f_dtt_buscar depend on this exact layout.
             dtr(p_str_columna) = str_fecha + " - " + str_fechaArriba

@@ -4,7 +4,9 @@
 <head runat="server"><title>Inicio</title><link rel="stylesheet" href="estilos.css" /></head>
 <body>
   <form id="frm_inicio" runat="server">
-    <div class="barra"><a href="preferencias.aspx">Preferencias</a></div>
+    <div class="barra"><a href="preferencias.aspx">Preferencias</a>
+      <asp:TextBox ID="txt_ayuda" runat="server" />
+      <samm:BotonImagen ID="btn_ayuda" runat="server" AlternateText="Ayuda" ImageUrl="~/img/ayuda.png" CausesValidation="false" /></div>
     <asp:PlaceHolder ID="plh_bloques" runat="server" />
   </form>
 </body>

@@ -7,6 +7,8 @@
 Public Class paginaInicio
     Inherits samm_web.FormularioASPX
     Protected WithEvents plh_bloques As PlaceHolder
+    Protected WithEvents txt_ayuda As TextBox
+    Protected WithEvents btn_ayuda As controles.BotonImagen
 
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
         If Request.QueryString("usuario") <> "" Then
@@ -25,6 +27,14 @@ Public Class paginaInicio
             pnl_bloque.Controls.Add(pnl_cuerpo)
             plh_bloques.Controls.Add(pnl_bloque)
         Next
+    End Sub
+
+    ''' <summary>The help popup, with the text of the box beside the button to search.</summary>
+    Protected Sub btn_ayuda_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles btn_ayuda.Click
+        popup.a_str_titulo = btn_ayuda.AlternateText
+        popup.a_str_control = "pop_ayuda.ascx"
+        popup.a_str_parametro = txt_ayuda.Text
+        popup.a_bol_visible = True
     End Sub
 
     Private Class bloque

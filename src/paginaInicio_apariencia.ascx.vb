@@ -295,11 +295,11 @@ Partial Public Class controles_paginaInicio_apariencia
         chb_cronograma.Items.Add(New ListItem(f_str_textoDesdeArchivoRecurso("res_metadata", "equ_equipo_telefonocontacto"), 8))
         chb_cronograma.Items.Add(New ListItem(f_str_textoDesdeArchivoRecurso("res_etiquetas_cnt", "horometroEsperado"), 9))
         chb_cronograma.Items.Add(New ListItem(f_str_textoDesdeArchivoRecurso("res_metadata", "cat_catalogo_equipo_catalogo_equipo"), 10))
-        ' Item text and value are the enum name. The save uses Text and the load sets
-        ' SelectedValue, so both must stay equal.
-        drp_calendOrg.Items.Add(enu_ordenamiento.cro_horometro.ToString)
-        drp_calendOrg.Items.Add(enu_ordenamiento.cro_diaentrada.ToString)
-        drp_calendOrg.Items.Add(enu_ordenamiento.cro_cliente.ToString)
+        ' Item text is the enum name and value its number: the saved layout is split on "_",
+        ' which the names contain, and s_cargarDatos falls back to value 0.
+        drp_calendOrg.Items.Add(New ListItem(enu_ordenamiento.cro_horometro.ToString, enu_ordenamiento.cro_horometro))
+        drp_calendOrg.Items.Add(New ListItem(enu_ordenamiento.cro_diaentrada.ToString, enu_ordenamiento.cro_diaentrada))
+        drp_calendOrg.Items.Add(New ListItem(enu_ordenamiento.cro_cliente.ToString, enu_ordenamiento.cro_cliente))
         drp_calendOrg.Attributes.Add("style", "text-align:left")
         ' Added after the order list is filled. Its place in the cronograma list depends only on
         ' this Add order.

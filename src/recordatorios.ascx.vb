@@ -59,8 +59,8 @@ Partial Class controles_paginaInicio_recordatorios
         If samm_datos.gui_bloqueHome.f_dttgui_bloqueHomes("nombreControl='" & "recordatorios" & "'", "", "id", web.f_str_empresaActual).Rows.Count = 1 Then
             If Not IsPostBack Then
                 a_bol_aplicaFiltro = False
-                ScriptManager.RegisterClientScriptInclude(Me.Page, GetType(Page), "barraHerramientas", ResolveUrl("../../js/Interfaz/barraHerramientas.js?") & Aplicacion.f_str_version)
             End If
+            Page.ClientScript.RegisterClientScriptInclude(GetType(Page), "barraHerramientas", ResolveUrl("../../js/Interfaz/barraHerramientas.js?") & Aplicacion.f_str_version)
             s_enlazar(li_id)
         End If
     End Sub

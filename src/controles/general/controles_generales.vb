@@ -90,7 +90,7 @@ Namespace Global.samm_controles
     ''' <summary>A date box: "fh" as the prefix asks for date and time, anything else a date.</summary>
     Public Class controles_general_fechaAvanzada
         Inherits UserControl
-        Protected WithEvents txt_fecha As TextBox
+        Protected WithEvents txt_fecha As HtmlControls.HtmlInputText
 
         Public Property a_str_prefijo As String
             Get
@@ -105,16 +105,16 @@ Namespace Global.samm_controles
         Public Property FechaSeleccionada As Date
             Get
                 Dim dat As Date
-                Date.TryParseExact(txt_fecha.Text, {"yyyy-MM-dd", "yyyy-MM-ddTHH:mm"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dat)
+                Date.TryParseExact(txt_fecha.Value, {"yyyy-MM-dd", "yyyy-MM-ddTHH:mm"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dat)
                 Return dat
             End Get
             Set(ByVal value As Date)
-                txt_fecha.Text = If(value = Nothing, "", value.ToString(If(a_str_prefijo = "fh", "yyyy-MM-ddTHH:mm", "yyyy-MM-dd"), Globalization.CultureInfo.InvariantCulture))
+                txt_fecha.Value = If(value = Nothing, "", value.ToString(If(a_str_prefijo = "fh", "yyyy-MM-ddTHH:mm", "yyyy-MM-dd"), Globalization.CultureInfo.InvariantCulture))
             End Set
         End Property
 
         Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
-            txt_fecha.TextMode = If(a_str_prefijo = "fh", TextBoxMode.DateTimeLocal, TextBoxMode.Date)
+            txt_fecha.Attributes("type") = If(a_str_prefijo = "fh", "datetime-local", "date")
             MyBase.OnPreRender(e)
         End Sub
     End Class
@@ -252,7 +252,6 @@ Namespace Global.samm_controles
                 m_str_cargado = a_str_control & "|" & a_str_parametro
                 CType(s_cargarControl(), samm_componentes.Componente).s_establecerParametro(a_str_parametro)
             End If
-            Visible = a_bol_visible
             If Not a_bol_visible Then m_str_cargado = Nothing
             If a_bol_mostrarSAMM Then CssClass = "popup popupSAMM"
             m_lbl_titulo.Text = HttpUtility.HtmlEncode(a_str_titulo)
@@ -263,6 +262,10 @@ Namespace Global.samm_controles
                 m_btn_cancelar.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_controles", "cancelar")
             End If
             MyBase.OnPreRender(e)
+        End Sub
+
+        Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
+            If a_bol_visible Then MyBase.Render(writer)
         End Sub
     End Class
 End Namespace

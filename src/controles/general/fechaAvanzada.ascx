@@ -1,2 +1,2 @@
 <%@ Control Language="C#" Inherits="samm_controles.controles_general_fechaAvanzada" %>
-<asp:TextBox ID="txt_fecha" runat="server" CssClass="fecha" />
+<input id="txt_fecha" type="text" runat="server" class="fecha" />

@@ -9,6 +9,6 @@
 <samm:tabs ID="tbp" runat="server" />
 <asp:GridView ID="grd_link" runat="server" AutoGenerateColumns="false" ShowHeader="false" GridLines="None">
   <Columns>
-    <asp:HyperLinkField DataTextField="texto" DataNavigateUrlFields="link" />
+    <asp:TemplateField><ItemTemplate><asp:HyperLink runat="server" Text='<%# Eval("texto") %>' NavigateUrl='<%# Eval("link") %>' /></ItemTemplate></asp:TemplateField>
   </Columns>
 </asp:GridView>
