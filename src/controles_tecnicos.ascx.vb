@@ -85,7 +85,7 @@ Partial Class controles_tecnicos
     Public Function f_dtt_buscar(p_str_filtroTab As String) As DataTable
         ' The amount is placed into "top N", so it falls back to 10 when the preference is empty
         ' or not a whole number.
-        Dim cantidadVencidos = f_str_leerPreferencia(enu_preferencias.dash_programacion_vencida_cantidad.ToString)
+        Dim cantidadVencidos = f_str_leerPreferencia(enu_preferencias.home_numeroRegistroTecnico.ToString)
         If cantidadVencidos = "" Then cantidadVencidos = "10"
         Dim cantidadNumero As Integer
         If Not Integer.TryParse(cantidadVencidos, cantidadNumero) Then cantidadVencidos = "10"
@@ -130,7 +130,7 @@ Partial Class controles_tecnicos
             _dtrErrores("texto") = f_str_textoInfo(pro("id"), pro.Item("ot"))
             ' Only orders whose start has passed get a report link. Later ones keep an empty link.
             If CType(pro("desde_fh"), DateTime) < Now Then
-                Dim preferenciaTec = f_str_leerPreferencia(enu_preferencias.desktop_validacion_link_reporteTecnico.ToString)
+                Dim preferenciaTec = f_str_leerPreferencia(enu_preferencias.doc_urlReporte.ToString)
                 ' An empty or "0" preference keeps the classic report page. Any other value uses
                 ' the service report, which also needs the order id.
                 If preferenciaTec = "" Or preferenciaTec = "0" Then
@@ -151,7 +151,7 @@ Partial Class controles_tecnicos
     ''' show, and an empty preference shows them all.
     ''' </summary>
     Public Function f_str_textoInfo(ByVal p_int_idprogramacion As Integer, p_int_idot As Integer) As String
-        Dim preferencia = f_str_leerPreferencia(enu_preferencias.desktop_validacion_mostrar_campos_OT.ToString)
+        Dim preferencia = f_str_leerPreferencia(enu_preferencias.home_CampoTrecnico.ToString)
         Dim _ot As New doc_documento_ot(p_int_idot, f_int_usuarioActual)
         Dim _prog As New ort_programacion(p_int_idprogramacion, f_int_usuarioActual)
         ' The shown end time is the start plus the summed durations of this entry and its children

@@ -4,6 +4,8 @@
 ''' chart as a table of at most five rows (texto, cantidad, porh, link). Like the home page, it
 ''' takes the user from the query string (?usuario=N) into the session. The links carry the
 ''' item's id for the list the application would open; here they lead back to this page.
+''' The markup holds a ScriptManager: under Mono, ScriptManager.RegisterStartupScript (which the
+''' chart calls) registers nothing on a page without one.
 ''' </summary>
 Public Class ejemploGrafica
     Inherits samm_web.FormularioASPX

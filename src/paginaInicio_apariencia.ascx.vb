@@ -719,6 +719,7 @@ Partial Public Class controles_paginaInicio_apariencia
 		End If
 
 
+		txt_canOtHome.Text = f_str_leerPreferencia(enu_preferencias.home_numeroRegistroTecnico.ToString)
 		If f_str_leerPreferencia(enu_preferencias.home_CampoTrecnico.ToString) <> "" Then
 			s_enlazarCBL(cbl_campoTecnico, f_str_leerPreferencia(enu_preferencias.home_CampoTrecnico.ToString))
 		End If

@@ -5,6 +5,7 @@
 <head runat="server"><title>Preferencias</title><link rel="stylesheet" href="estilos.css" /></head>
 <body>
   <form id="frm_preferencias" runat="server">
+    <asp:ScriptManager ID="scm" runat="server" EnablePartialRendering="false" />
     <div class="barra"><a href="paginaInicio.aspx">Inicio</a></div>
     <samm:apariencia ID="apariencia" runat="server" />
   </form>

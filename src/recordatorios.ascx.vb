@@ -60,7 +60,7 @@ Partial Class controles_paginaInicio_recordatorios
             If Not IsPostBack Then
                 a_bol_aplicaFiltro = False
             End If
-            Page.ClientScript.RegisterClientScriptInclude(GetType(Page), "barraHerramientas", ResolveUrl("../../js/Interfaz/barraHerramientas.js?") & Aplicacion.f_str_version)
+            ScriptManager.RegisterClientScriptInclude(Me.Page, GetType(Page), "barraHerramientas", ResolveUrl("../../js/Interfaz/barraHerramientas.js?") & Aplicacion.f_str_version)
             s_enlazar(li_id)
         End If
     End Sub

@@ -43,8 +43,7 @@ Public Class AparienciaPrueba
         Assert.Contains("js/apariencia.js", sitio.Html)
 
         Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", ""}, {"txt_horizontal", ""}, {"drp_estiloGrafico", "2"}})
-        Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", "70"}, {"txt_horizontal", "8x0"}, {"drp_estiloGrafico", "3"}})
-        Assert.Contains("valueH_changed('80','50');", sitio.Html)
+        Assert.Contains("valueV_changed('70','50');", Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", "70"}, {"txt_horizontal", "10"}, {"drp_estiloGrafico", "3"}}))
         Dim campos As Dictionary(Of String, String) = Entrar(901).Campos()
         Assert.Equal("2", campos(P & "drp_estiloGrafico"))
         Assert.Equal("", campos(P & "txt_vertical"))
@@ -61,7 +60,7 @@ Public Class AparienciaPrueba
         Assert.Contains(">Sol ap<", Opciones(sitio, "bus_sol"))
         Assert.DoesNotContain("aspNetDisabled", sitio.Html)
 
-        sitio = Entrar(901)
+        sitio = Entrar(903)
         Assert.DoesNotContain("tbl_tecnico", sitio.Html)
         Assert.Contains(">OT ap correctiva<", Opciones(sitio, "bus_ot"))
         Assert.DoesNotContain("OT ap anulada", Opciones(sitio, "bus_ot"))

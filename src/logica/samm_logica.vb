@@ -10,9 +10,6 @@ Namespace Global.samm_logica
         bus_edicion
         bus_estado
         bus_filaGrilla
-        dash_programacion_vencida_cantidad
-        desktop_validacion_link_reporteTecnico
-        desktop_validacion_mostrar_campos_OT
         doc_campoItemDoc
         doc_docId
         doc_docIdAlquiler

@@ -9,4 +9,4 @@ INSERT INTO doc_subtipoDocumento (id, id_empresa, id_tipoDocumento, subtipoDocum
 INSERT INTO seg_perfil_subtipoDocumento (id, id_empresa, id_perfil, id_subtipoDocumento, active) VALUES
   (900, 1, 19, 900, 1), (901, 1, 19, 904, 1), (902, 1, 19, 905, 0);
 INSERT INTO seg_usuario (id, id_empresa, usuario, id_perfil, id_cargo, id_grupo) VALUES
-  (900, 1, 'apariencia', 19, 1, 1), (901, 1, 'apariencia simple', 29, 1, 1), (902, 1, 'apariencia borrar', 29, 1, 1);
+  (900, 1, 'apariencia', 19, 1, 1), (901, 1, 'apariencia simple', 29, 1, 1), (902, 1, 'apariencia borrar', 29, 1, 1), (903, 1, 'apariencia nueva', 29, 1, 1);

@@ -5,8 +5,8 @@ INSERT INTO seg_perfil (id, perfil) VALUES (16, 'Técnicos');
 INSERT INTO seg_perfil_bloqueHome (id, id_empresa, id_perfil, id_bloqueHome, orden) VALUES (600, 1, 16, 2, 1);
 INSERT INTO seg_usuario (id, id_empresa, usuario, id_perfil, id_cargo, id_grupo) VALUES (600, 1, 'tec600', 16, 2, 600),
   (601, 1, 'coord601', 16, 3, 600), (602, 1, 'otro602', 16, 1, 601), (604, 1, 'tec604', 16, 2, 600), (605, 1, 'tec605', 16, 2, 601);
-INSERT INTO seg_preferencia (id_usuario, preferencia, valor) VALUES (604, 'dash_programacion_vencida_cantidad', '1'),
-  (604, 'desktop_validacion_mostrar_campos_OT', '53'), (604, 'desktop_validacion_link_reporteTecnico', '1');
+INSERT INTO seg_preferencia (id_usuario, preferencia, valor) VALUES (604, 'home_numeroRegistroTecnico', '1'),
+  (604, 'home_CampoTrecnico', '5,3'), (604, 'doc_urlReporte', '1');
 INSERT INTO ter_tercero (id, id_empresa, tercero, tercero_nombreCorto) VALUES (600, 1, 'Cliente Seiscientos S.A.', 'Cliente600');
 INSERT INTO ter_sucursal (id, id_tercero, sucursal) VALUES (600, 600, 'Sucursal600');
 INSERT INTO equ_equipo (id, equipo) VALUES (600, 'Equipo600');

@@ -1,6 +1,5 @@
 <%@ Control Language="C#" Inherits="samm_componentes.controles_paginaInicio_apariencia" %>
 <script type="text/javascript" src="js/apariencia.js"></script>
-<asp:ScriptManager ID="scm_apariencia" runat="server" EnablePartialRendering="false" />
 <table class="apariencia">
   <tr><th colspan="2"><asp:Label ID="Label1" runat="server" Text="Búsqueda" /></th></tr>
   <tr>
