@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The example host of the chart (controles_paginaInicio_inc_grafica): two tabs, each a count of
 ''' the user's company (documents per state, pending items per document type), handed to the
-''' chart as a table of at most five rows (texto, cantidad, porh, link). Like the home page, it
-''' takes the user from the query string (?usuario=N) into the session. The links carry the
+''' chart as a table of at most five rows (texto, cantidad, porh, link). The user comes from
+''' the sign-in stand-in of FormularioASPX (?usuario=N). The links carry the
 ''' item's id for the list the application would open; here they lead back to this page.
 ''' The markup holds a ScriptManager: under Mono, ScriptManager.RegisterStartupScript (which the
 ''' chart calls) registers nothing on a page without one.
@@ -14,7 +14,6 @@ Public Class ejemploGrafica
     Private ReadOnly m_lst_tabs As New List(Of LinkButton)
 
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        If Request.QueryString("usuario") <> "" Then Session("usuario") = CInt(Request.QueryString("usuario"))
         MyBase.OnInit(e)
         s_crearTab("estados|1", samm_web.web.f_str_textoDesdeArchivoRecurso("res_metadata", "doc_estadotipodocumento_estadotipodocumento"))
         s_crearTab("pendientes|2", samm_web.web.f_str_textoDesdeArchivoRecurso("res_metadata", "sugeridos_tab_tipoDocumento"))

@@ -1,8 +1,7 @@
 ''' <summary>
 ''' The home page: the blocks of the user's profile, each in its own naming container with its
 ''' title (lbl_titulo) and the control ~/controles/paginaInicio/[nombreControl].ascx, made again on
-''' every request. Sign-in is not rebuilt here: a stand-in takes the user id from the query
-''' string (?usuario=N) into the session.
+''' every request. The user comes from the sign-in stand-in of FormularioASPX (?usuario=N).
 ''' </summary>
 Public Class paginaInicio
     Inherits samm_web.FormularioASPX
@@ -11,10 +10,6 @@ Public Class paginaInicio
     Protected WithEvents btn_ayuda As controles.BotonImagen
 
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        If Request.QueryString("usuario") <> "" Then
-            Session("usuario") = CInt(Request.QueryString("usuario"))
-            Session("preferencias") = Nothing
-        End If
         MyBase.OnInit(e)
         For Each dtr As DataRow In capadatos.samm_datos.seg_perfil_bloqueHome.f_dttseg_perfil_bloqueHomes("active = 1 and id_perfil = " & CInt(samm_web.web.f_str_rolActual), "orden",
                                        "gui_bloquehome_nombreControl AS control, gui_bloquehome_bloqueHome AS titulo", samm_web.web.f_str_empresaActual).Rows

@@ -42,6 +42,11 @@ Namespace Global.capadatos.samm_datos
             Return f_dtt_ejecutarcomando(str_sql & str_limite, p_str_empresa)
         End Function
 
+        ''' <summary>Whether the table or view has the column (names compared without case).</summary>
+        Public Shared Function f_bol_tieneColumna(ByVal p_str_tabla As String, ByVal p_str_columna As String) As Boolean
+            Return f_dtt_ejecutarcomando("SELECT 1 FROM information_schema.columns WHERE table_schema = DATABASE() AND LOWER(table_name) = LOWER(@p0) AND LOWER(column_name) = LOWER(@p1)", p_str_tabla, p_str_columna).Rows.Count > 0
+        End Function
+
         ''' <summary>
         ''' Loads the row of view_tabla with this id into the public a_tipo_columna members; a
         ''' missing row leaves them empty.

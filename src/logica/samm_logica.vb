@@ -133,8 +133,7 @@ Namespace Global.samm_logica
         End Function
         ''' <summary>The column of view_tabla that holds a field: tabla_campo when the view has it, else the field.</summary>
         Public Shared Function f_str_nombreColumnaVista(ByVal p_str_campo As String, ByVal p_str_tabla As String) As String
-            Dim dtt As DataTable = capadatos.samm_datos.tablas.f_dtt_ejecutarcomando("SELECT column_name FROM information_schema.columns WHERE table_schema = DATABASE() AND LOWER(table_name) = LOWER(@p0) AND LOWER(column_name) = LOWER(@p1)", "view_" & p_str_tabla, p_str_tabla & "_" & p_str_campo)
-            Return If(dtt.Rows.Count > 0, dtt.Rows(0)(0).ToString, p_str_campo)
+            Return If(capadatos.samm_datos.tablas.f_bol_tieneColumna("view_" & p_str_tabla, p_str_tabla & "_" & p_str_campo), p_str_tabla & "_" & p_str_campo, p_str_campo)
         End Function
         Public Shared Function f_dtt_datosXtabla(ByVal p_str_tabla As String, ByVal p_str_filtro As String, ByVal p_str_campos As String, ByVal p_str_empresa As String) As DataTable
             Return capadatos.samm_datos.tablas.f_dtt_vista(p_str_tabla, p_str_filtro, "", p_str_campos, p_str_empresa)

@@ -25,7 +25,7 @@ Namespace Global.samm_web
 
         ''' <summary>The user's company; "" for a table that is not kept per company.</summary>
         Public Function f_str_empresaActual(Optional ByVal p_str_tabla As String = "") As String
-            If p_str_tabla <> "" AndAlso capadatos.samm_datos.tablas.f_dtt_ejecutarcomando("SELECT 1 FROM information_schema.columns WHERE table_schema = DATABASE() AND LOWER(table_name) = LOWER(@p0) AND column_name = 'id_empresa'", p_str_tabla).Rows.Count = 0 Then Return ""
+            If p_str_tabla <> "" AndAlso Not capadatos.samm_datos.tablas.f_bol_tieneColumna(p_str_tabla, "id_empresa") Then Return ""
             Return f_str_empresaUsuario()
         End Function
 
@@ -83,13 +83,20 @@ Namespace Global.samm_web
         End Sub
     End Module
 
-    ''' <summary>The base page: it owns the popup.</summary>
+    ''' <summary>
+    ''' The base page: it owns the popup. Sign-in is not rebuilt here: a stand-in takes the user id
+    ''' from the query string (?usuario=N) into the session.
+    ''' </summary>
     Public Class FormularioASPX
         Inherits Page
 
         Public ReadOnly Property popup As New samm_controles.controles_popup With {.ID = "popup"}
 
         Protected Overrides Sub OnInit(ByVal e As EventArgs)
+            If Request.QueryString("usuario") <> "" Then
+                Session("usuario") = CInt(Request.QueryString("usuario"))
+                Session("preferencias") = Nothing
+            End If
             MyBase.OnInit(e)
             Form.Controls.Add(popup)
         End Sub
