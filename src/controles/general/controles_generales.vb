@@ -228,10 +228,16 @@ Namespace Global.samm_controles
             End Set
         End Property
 
+        Private ReadOnly Property m_str_clave As String
+            Get
+                Return a_str_control & "|" & a_str_parametro
+            End Get
+        End Property
+
         ''' <summary>On a postback the shown control is made again, so its own events run.</summary>
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado = a_str_control & "|" & a_str_parametro Then s_cargarControl()
+            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado = m_str_clave Then s_cargarControl()
         End Sub
 
         Private Function s_cargarControl() As Control
@@ -248,8 +254,8 @@ Namespace Global.samm_controles
         End Sub
 
         Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
-            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado <> a_str_control & "|" & a_str_parametro Then
-                m_str_cargado = a_str_control & "|" & a_str_parametro
+            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado <> m_str_clave Then
+                m_str_cargado = m_str_clave
                 CType(s_cargarControl(), samm_componentes.Componente).s_establecerParametro(a_str_parametro)
             End If
             If Not a_bol_visible Then m_str_cargado = Nothing
