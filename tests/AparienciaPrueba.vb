@@ -51,7 +51,8 @@ Public Class AparienciaPrueba
 
     <Fact>
     Public Sub TecnicosYSubtiposSegunElPerfil()
-        Dim sitio As Sitio = Entrar(900)
+        Dim sitio As New Sitio
+        sitio.Abrir("preferencias.aspx?usuario=900")
         Assert.Contains("id=""apariencia_tbl_tecnico""", sitio.Html)
         Assert.Contains(">OT ap preventiva<", Opciones(sitio, "bus_ot"))
         Assert.DoesNotContain("OT ap correctiva", Opciones(sitio, "bus_ot"))
@@ -60,7 +61,7 @@ Public Class AparienciaPrueba
         Assert.Contains(">Sol ap<", Opciones(sitio, "bus_sol"))
         Assert.DoesNotContain("aspNetDisabled", sitio.Html)
 
-        sitio = Entrar(903)
+        sitio.Abrir("preferencias.aspx?usuario=903")
         Assert.DoesNotContain("tbl_tecnico", sitio.Html)
         Assert.Contains(">OT ap correctiva<", Opciones(sitio, "bus_ot"))
         Assert.DoesNotContain("OT ap anulada", Opciones(sitio, "bus_ot"))

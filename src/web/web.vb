@@ -92,11 +92,16 @@ Namespace Global.samm_web
 
         Public ReadOnly Property popup As New samm_controles.controles_popup With {.ID = "popup"}
 
-        Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        ''' <summary>The user before any control's Init reads it.</summary>
+        Protected Overrides Sub OnPreInit(ByVal e As EventArgs)
             If Request.QueryString("usuario") <> "" Then
                 Session("usuario") = CInt(Request.QueryString("usuario"))
                 Session("preferencias") = Nothing
             End If
+            MyBase.OnPreInit(e)
+        End Sub
+
+        Protected Overrides Sub OnInit(ByVal e As EventArgs)
             MyBase.OnInit(e)
             Form.Controls.Add(popup)
         End Sub
