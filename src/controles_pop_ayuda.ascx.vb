@@ -22,12 +22,13 @@ Partial Class controles_pop_ayuda
         hyp_link.Visible = False
 
 
-        ' A missing "urlSoporte" setting makes GetValue throw, which hides the request panel.
+        ' A missing "urlSoporte" setting makes GetValue throw, which hides the request panel, as
+        ' an empty one does.
         Try
             Dim _appSettings As Configuration.AppSettingsReader = New Configuration.AppSettingsReader()
             Dim vec_urlBase As String = _appSettings.GetValue("urlSoporte", GetType(String)).ToString()
             Dim arrayUrlBase As String() = vec_urlBase.Split(";")
-            If arrayUrlBase.Length > 0 Then
+            If arrayUrlBase(0) <> "" Then
                 PanelSolicitud.Visible = True
             Else
                 PanelSolicitud.Visible = False

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The example host of the chart (controles_paginaInicio_inc_grafica): two tabs, each a count of
 ''' the user's company (documents per state, pending items per document type), handed to the
-''' chart as a table of at most five rows (texto, cantidad, porh, link). The user comes from
+''' chart as a table (texto, cantidad, porh, link). The user comes from
 ''' the sign-in stand-in of FormularioASPX (?usuario=N). The links carry the
 ''' item's id for the list the application would open; here they lead back to this page.
 ''' The markup holds a ScriptManager: under Mono, ScriptManager.RegisterStartupScript (which the
@@ -44,7 +44,7 @@ Public Class ejemploGrafica
         s_seleccionTab(CType(e, CommandEventArgs).CommandArgument)
     End Sub
 
-    ''' <summary>The chart's table for the tab: the top five groups, porh of their total.</summary>
+    ''' <summary>The chart's table for the tab: the groups by count, porh of their total.</summary>
     Private Sub s_seleccionTab(ByVal p_str_tab As String)
         tbp.a_str_tabActivo = p_str_tab
         Dim dtt As DataTable
@@ -53,14 +53,14 @@ Public Class ejemploGrafica
             grf_grafica.a_str_campo = "id_estadoTipoDocumento"
             dtt = capadatos.samm_datos.tablas.f_dtt_ejecutarcomando("SELECT e.id, e.estadoTipoDocumento AS texto, COUNT(*) AS cantidad FROM doc_documento d " &
                 "JOIN doc_estadoTipoDocumento e ON e.id = d.id_estadoTipoDocumento WHERE d.active = 1 AND d.id_empresa = @p0 " &
-                "GROUP BY e.id, e.estadoTipoDocumento ORDER BY cantidad DESC LIMIT 5", samm_web.web.f_str_empresaActual)
+                "GROUP BY e.id, e.estadoTipoDocumento ORDER BY cantidad DESC", samm_web.web.f_str_empresaActual)
         Else
             grf_grafica.a_str_tabla = "doc_pendienteDocumento"
             grf_grafica.a_str_campo = "id_tipoDocumento"
             dtt = capadatos.samm_datos.tablas.f_dtt_ejecutarcomando("SELECT t.id, t.tipoDocumento AS texto, COUNT(*) AS cantidad FROM doc_pendienteDocumento p " &
                 "JOIN doc_documento d ON d.id = p.id_documento JOIN doc_tipoDocumento t ON t.id = p.id_tipoDocumento " &
                 "WHERE p.active = 1 AND p.olvidar = 0 AND d.active = 1 AND d.id_empresa = @p0 " &
-                "GROUP BY t.id, t.tipoDocumento ORDER BY cantidad DESC LIMIT 5", samm_web.web.f_str_empresaActual)
+                "GROUP BY t.id, t.tipoDocumento ORDER BY cantidad DESC", samm_web.web.f_str_empresaActual)
         End If
         dtt.Columns.Add("porh", GetType(Integer))
         dtt.Columns.Add("link", GetType(String))

@@ -138,7 +138,7 @@ Partial Class controles_paginaInicio_inc_grafica
         Dim lint_i As Integer = 0
         Dim lhtmr_rowdet As HtmlControls.HtmlTableRow = Nothing
         Dim lhtmc_celldet As HtmlControls.HtmlTableCell = Nothing
-        ' Row i takes colour i, so the table must have at most five rows.
+        ' Row i takes colour i, starting again after the fifth, as the chart's slices do.
         Dim larr_colores() As String = {"FF6347", "999900", "008080", "B22222", "8B008B"}
 
 
@@ -149,7 +149,7 @@ Partial Class controles_paginaInicio_inc_grafica
             With lhtmc_celldet
                 .Width = 15
                 .Height = 15
-                .BgColor = "#" & larr_colores(lint_i)
+                .BgColor = "#" & larr_colores(lint_i Mod larr_colores.Length)
             End With ' para crear el color
             ' The link sits inside a JavaScript string here and inside an HTML attribute below,
             ' hence the different encoders.

@@ -150,7 +150,7 @@ Partial Public Class controles_paginaInicio_apariencia
             ' preferences. The form then shows what was just saved.
             s_cargarDatos()
 
-        ElseIf txt_horizontal.Text <= t_int_limite AndAlso txt_vertical.Text <= t_int_limite AndAlso (txt_vertical.Text > 0 AndAlso txt_horizontal.Text > 0) Then
+        ElseIf Miscelanea.EsNumero(txt_horizontal.Text) AndAlso Miscelanea.EsNumero(txt_vertical.Text) AndAlso txt_horizontal.Text <= t_int_limite AndAlso txt_vertical.Text <= t_int_limite AndAlso (txt_vertical.Text > 0 AndAlso txt_horizontal.Text > 0) Then
             If txt_horizontal.Text = "0" Then
                 txt_horizontal.Text = "1"
             End If

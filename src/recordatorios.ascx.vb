@@ -55,8 +55,8 @@ Partial Class controles_paginaInicio_recordatorios
     End Property
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim li_id As Integer
-        li_id = CType(samm_datos.gui_bloqueHome.f_dttgui_bloqueHomes("nombreControl='" & "recordatorios" & "'", "", "id", web.f_str_empresaActual).Rows(0)("id"), Integer)
         If samm_datos.gui_bloqueHome.f_dttgui_bloqueHomes("nombreControl='" & "recordatorios" & "'", "", "id", web.f_str_empresaActual).Rows.Count = 1 Then
+            li_id = CType(samm_datos.gui_bloqueHome.f_dttgui_bloqueHomes("nombreControl='" & "recordatorios" & "'", "", "id", web.f_str_empresaActual).Rows(0)("id"), Integer)
             If Not IsPostBack Then
                 a_bol_aplicaFiltro = False
             End If
@@ -398,7 +398,7 @@ Partial Class controles_paginaInicio_recordatorios
                         End If
                     ElseIf IsNumeric(ltxt_buscar.Text) Then
                         ls_filtro = ls_filtro & " and [" & llbl_campo.Text & "] =" & _
-                        ltxt_buscar.Text
+                        CDbl(ltxt_buscar.Text).ToString(Globalization.CultureInfo.InvariantCulture)
                     End If
                 End If
             End If

@@ -43,6 +43,7 @@ Public Class AparienciaPrueba
         Assert.Contains("js/apariencia.js", sitio.Html)
 
         Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", ""}, {"txt_horizontal", ""}, {"drp_estiloGrafico", "2"}})
+        Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", ""}, {"txt_horizontal", "10"}, {"drp_estiloGrafico", "3"}})
         Assert.Contains("valueV_changed('70','50');", Guardar(Entrar(901), New Dictionary(Of String, String) From {{"txt_vertical", "70"}, {"txt_horizontal", "10"}, {"drp_estiloGrafico", "3"}}))
         Dim campos As Dictionary(Of String, String) = Entrar(901).Campos()
         Assert.Equal("2", campos(P & "drp_estiloGrafico"))

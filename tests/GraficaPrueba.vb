@@ -39,5 +39,10 @@ Public Class GraficaPrueba
         sitio.Enviar(objetivo:=TabPendientes)
         Assert.DoesNotContain("iniciarC(", sitio.Html)
         Assert.Contains("lnk_tabActivo"">Tipo de documento", sitio.Html)
+
+        ' Six types and five colours: the sixth row of the legend takes the first colour again.
+        sitio.Abrir(Pagina & "802")
+        sitio.Enviar(objetivo:=TabPendientes)
+        Assert.Equal({"FF6347", "999900", "008080", "B22222", "8B008B", "FF6347"}, Regex.Matches(sitio.Html, "bgcolor=""#(\w+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray)
     End Sub
 End Class

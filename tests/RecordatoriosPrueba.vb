@@ -22,6 +22,12 @@ Public Class RecordatoriosPrueba
         sitio.Enviar(objetivo:=Bloque & "grd_link$ctl02$lnk_cantidad")
         Assert.Contains("OT 1001 - Motor sur Recordatorio", sitio.Texto())
         Assert.Contains("Comentario Enviar informe", sitio.Texto())
+
+        ' A company with no reminders block of its own: the block stays empty.
+        sitio = New Sitio
+        sitio.Abrir("paginaInicio.aspx?usuario=1002")
+        Assert.Contains(">Recordatorios</span>", sitio.Html)
+        Assert.DoesNotContain("lnk_cantidad", sitio.Html)
     End Sub
 
     ''' <summary>The block's total after filtering by one criterion (the n-th field of that name).</summary>
@@ -38,6 +44,7 @@ Public Class RecordatoriosPrueba
         Dim hoy As String = Date.Today.ToString("yyyy-MM-dd")
         Assert.Equal(1, Total("txt_buscar", "bomba"))
         Assert.Equal(2, Total("txt_numero", "1001"))
+        Assert.Equal(2, Total("txt_numero", "1001,0"))
         Assert.Equal(2, Total("bus_buscar$drp_valor", "2"))
         Assert.Equal(1, Total("rbl_buscar", "1"))
         Assert.Equal(2, Total("fec_buscar$txt_fecha", hoy))
