@@ -121,7 +121,7 @@ Partial Class controles_tecnicos
         ' Only top-level type 3 entries (id_programacion=0) count. They must start at or after the
         ' log end, and their order must not be in state CAN or CER. The earliest come first, up to
         ' the configured amount.
-        Dim dtt As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_programacion=0 and desde_fh>=" & capadatos.samm_datos.Quavavan.f_str_fechaBD_hora(fechaUltimoLog) _
+        Dim dtt As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_programacion=0 and desde_fh>=" & capadatos.samm_datos.Fechas.f_str_fechaBD_hora(fechaUltimoLog) _
                                                                                        & " and [doc_documento_ot_id_estadoTipoDocumento] in(select id from doc_estadoTipoDocumento where active=1 and estadoTipoDocumento_codigo not in ('CAN','CER')) and id_tipoprogramacion=" & 3 & " and id_usuario=" & idUsuario, "desde_fh",
                                                                                        "top " & cantidadVencidos & "  id,[id_documento.ot] as ot,doc_documento_ot_prefijo as prefijo, doc_documento_ot_documento_numero as numero,desde_fh",
                                                                                                                f_str_empresaActual)

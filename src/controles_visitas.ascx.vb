@@ -305,10 +305,10 @@ Public Class controles_visitas
 
         ' Dates not after the minimum in this check count as no bound.
         If CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada)
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Fechas.f_str_fechaBD_hora(CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada)
         End If
         If CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Quavavan.f_str_fechaBD_hora(CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada)
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Fechas.f_str_fechaBD_hora(CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada)
         End If
 
         dtt_temp = cnt_visitaFija.f_dttcnt_visitaFijas("[id_documento.ot]=0 " + p_str_filtroTab + str_filtroBusqueda, "", _

@@ -430,7 +430,7 @@ Partial Class controles_paginaInicio_recordatorios
                 If lfec_campo.FechaSeleccionada <> Nothing Then
                     If llbl_atributo.Text = "1" Then
                         Dim ls_idsDocumento As String
-                        ls_idsDocumento = f_str_idsDocumentoXAtributo(samm_datos.Quavavan.f_str_fechaBD(lfec_campo.FechaSeleccionada), _
+                        ls_idsDocumento = f_str_idsDocumentoXAtributo(samm_datos.Fechas.f_str_fechaBD(lfec_campo.FechaSeleccionada), _
                                                                             enu_tipoAtributo.Fecha, _
                                                                             " > ")
                         If ls_idsDocumento <> "" Then
@@ -439,7 +439,7 @@ Partial Class controles_paginaInicio_recordatorios
                             ls_camposAtributo = ls_camposAtributo & " and id in (-1) "
                         End If
                     Else
-                        ls_filtro = ls_filtro & " and [" & llbl_campo.Text & "] >" & samm_datos.Quavavan.f_str_fechaBD(lfec_campo.FechaSeleccionada)
+                        ls_filtro = ls_filtro & " and [" & llbl_campo.Text & "] >" & samm_datos.Fechas.f_str_fechaBD(lfec_campo.FechaSeleccionada)
                     End If
                 End If
 
@@ -447,7 +447,7 @@ Partial Class controles_paginaInicio_recordatorios
                 If lfec_campo.FechaSeleccionada <> Nothing Then
                     If llbl_atributo.Text = "1" Then
                         Dim ls_idsDocumento As String
-                        ls_idsDocumento = f_str_idsDocumentoXAtributo(samm_datos.Quavavan.f_str_fechaBD(lfec_campo.FechaSeleccionada), _
+                        ls_idsDocumento = f_str_idsDocumentoXAtributo(samm_datos.Fechas.f_str_fechaBD(lfec_campo.FechaSeleccionada), _
                                                                             enu_tipoAtributo.Fecha, _
                                                                             " < ")
                         If ls_idsDocumento <> "" Then
@@ -456,7 +456,7 @@ Partial Class controles_paginaInicio_recordatorios
                             ls_camposAtributo = ls_camposAtributo & " and id in (-1) "
                         End If
                     Else
-                        ls_filtro = ls_filtro & " and [" & llbl_campo.Text & "] <" & samm_datos.Quavavan.f_str_fechaBD(lfec_campo.FechaSeleccionada)
+                        ls_filtro = ls_filtro & " and [" & llbl_campo.Text & "] <" & samm_datos.Fechas.f_str_fechaBD(lfec_campo.FechaSeleccionada)
                     End If
                 End If
             End If

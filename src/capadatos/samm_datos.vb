@@ -64,7 +64,7 @@ Namespace Global.capadatos.samm_datos
     End Class
 
     ''' <summary>Dates written for SQL, unquoted digits.</summary>
-    Public Class Quavavan
+    Public Class Fechas
         Public Shared Function f_str_fechaBD(ByVal p_dat_fecha As Date) As String
             Return p_dat_fecha.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
         End Function
