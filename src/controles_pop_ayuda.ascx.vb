@@ -49,25 +49,25 @@ Partial Class controles_pop_ayuda
             _result = samm_logica.Documento.f_str_CrearSolicitudAyuda(str_descripcion, web.f_int_usuarioActual(), web.f_str_empresaUsuario(), web.f_str_licencia(True))
 
             If _result <> "" Then
-                Dim jsonObject__ As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.Linq.JObject.Parse(_result)
+                Dim jsonObject As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.Linq.JObject.Parse(_result)
 
-                If jsonObject__.Count > 0 Then
+                If jsonObject.Count > 0 Then
                     '//Si se creo la solicitud 
-                    If jsonObject__("id").ToString() > 0 Then
+                    If jsonObject("id").ToString() > 0 Then
                         Dim appConfig As Configuration.AppSettingsReader = New Configuration.AppSettingsReader()
                         Dim vec_urlBase As String = appConfig.GetValue("urlSoporte", GetType(String)).ToString()
                         Dim arrayUrlBase As String() = vec_urlBase.Split(";")
                         ' The first semicolon-separated entry is the base address of the request
                         ' link.
                         Dim url_welvolia As String = arrayUrlBase(0)
-                        hyp_link.Text = CType(jsonObject__("descripcion"), String)
-                        hyp_link.NavigateUrl = url_welvolia & "/forms/doc/doc_documento_solicitud.aspx?id=" & jsonObject__("id").ToString()
+                        hyp_link.Text = CType(jsonObject("descripcion"), String)
+                        hyp_link.NavigateUrl = url_welvolia & "/forms/doc/doc_documento_solicitud.aspx?id=" & jsonObject("id").ToString()
                         hyp_link.Visible = True
                         lbl_respuesta.Text = web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "consulta_solicitud")
                         lbl_respuesta.Visible = True
                     Else
                         '// Mostrar mensaje de error
-                        lbl_respuesta.Text = CType(jsonObject__("descripcion"), String)
+                        lbl_respuesta.Text = CType(jsonObject("descripcion"), String)
                         lbl_respuesta.Visible = True
                     End If
                 Else

@@ -94,7 +94,7 @@ Partial Class controles_tecnicos
         _dtt.Columns.Add("texto")
         _dtt.Columns.Add("cantidad")
         _dtt.Columns.Add("desde_fh")
-        Dim _dtrErrores As DataRow
+        Dim _dtrFila As DataRow
         ' Stays "-1" when nobody is picked and the current user is not a technician.
         Dim idUsuario As String = "-1"
         If bus_usuario.ValorSeleccionado > 0 Then
@@ -126,21 +126,21 @@ Partial Class controles_tecnicos
                                                                                        "top " & cantidadVencidos & "  id,[id_documento.ot] as ot,doc_documento_ot_prefijo as prefijo, doc_documento_ot_documento_numero as numero,desde_fh",
                                                                                                                f_str_empresaActual)
         For Each pro As DataRow In dtt.Rows
-            _dtrErrores = _dtt.NewRow
-            _dtrErrores("texto") = f_str_textoInfo(pro("id"), pro.Item("ot"))
+            _dtrFila = _dtt.NewRow
+            _dtrFila("texto") = f_str_textoInfo(pro("id"), pro.Item("ot"))
             ' Only orders whose start has passed get a report link. Later ones keep an empty link.
             If CType(pro("desde_fh"), DateTime) < Now Then
                 Dim preferenciaTec = f_str_leerPreferencia(enu_preferencias.doc_urlReporte.ToString)
                 ' An empty or "0" preference keeps the classic report page. Any other value uses
                 ' the service report, which also needs the order id.
                 If preferenciaTec = "" Or preferenciaTec = "0" Then
-                    _dtrErrores("link") = "~/forms/ort/ort_reporteTecnico.aspx?prog=" & pro("id")
+                    _dtrFila("link") = "~/forms/ort/ort_reporteTecnico.aspx?prog=" & pro("id")
                 Else
-                    _dtrErrores("link") = "~/interfaces/servicio/reporte.aspx?prog=" & pro("id") & "&idot=" & pro.Item("ot")
+                    _dtrFila("link") = "~/interfaces/servicio/reporte.aspx?prog=" & pro("id") & "&idot=" & pro.Item("ot")
                 End If
             End If
-            _dtrErrores("desde_fh") = pro("desde_fh")
-            _dtt.Rows.Add(_dtrErrores)
+            _dtrFila("desde_fh") = pro("desde_fh")
+            _dtt.Rows.Add(_dtrFila)
         Next
         f_dtt_buscar = _dtt
 
@@ -156,14 +156,14 @@ Partial Class controles_tecnicos
         Dim _prog As New ort_programacion(p_int_idprogramacion, f_int_usuarioActual)
         ' The shown end time is the start plus the summed durations of this entry and its children
         ' of type 3. For example, 09:00 with 1 and 1.5 hours gives "09:00-11:30".
-        Dim _should_desde_fh_extendida As DateTime = _prog.a_dat_desde_fh.AddHours(ort_programacion.f_dttort_programaciones("id_tipoprogramacion=3 and (id=" & p_int_idprogramacion & " or [id_programacion]=" & p_int_idprogramacion & ") ) group by (id ", "",
+        Dim _desde_fh_extendida As DateTime = _prog.a_dat_desde_fh.AddHours(ort_programacion.f_dttort_programaciones("id_tipoprogramacion=3 and (id=" & p_int_idprogramacion & " or [id_programacion]=" & p_int_idprogramacion & ") ) group by (id ", "",
                                   " top 1 id ," &
                                   "( select  sum(pro.duracion) from ort_programacion pro where(pro.id=" & p_int_idprogramacion & " or pro.id_programacion=" & p_int_idprogramacion & ") and pro.id_tipoProgramacion =3) as 'duracion'",
                                                                               f_str_empresaActual).Rows(0).Item("duracion"))
         Dim texto As String = ""
         If preferencia.Contains("4") Or preferencia = "" Then
             texto = texto & Format(_prog.a_dat_desde_fh, "ddddd dd MMM") & " ["
-            texto = texto & Format(_prog.a_dat_desde_fh, "HH:mm") & "-" & Format(_should_desde_fh_extendida, "HH:mm")
+            texto = texto & Format(_prog.a_dat_desde_fh, "HH:mm") & "-" & Format(_desde_fh_extendida, "HH:mm")
             texto = texto & "]</br>"
         End If
 

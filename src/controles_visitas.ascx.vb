@@ -109,7 +109,7 @@ Public Class controles_visitas
         grd_link.DataBind()
 
     End Sub
-    Public Function f_dat_fecha(ByVal p_dat_fecha As Date, ByVal p_int_tamaño As Integer, Optional ByVal p_int_add As Integer = 0) As String
+    Public Function f_str_fecha(ByVal p_dat_fecha As Date, ByVal p_int_tamaño As Integer, Optional ByVal p_int_add As Integer = 0) As String
 
         Dim str_fecha As String
         p_dat_fecha = p_dat_fecha.AddHours(p_int_add)
@@ -120,7 +120,7 @@ Public Class controles_visitas
     End Function
     Public Function f_dtt_acomodarFechas(ByVal p_dat_principal As Date, ByVal p_dtv As DataView, ByVal p_int_items As Double, ByVal p_str_columna As String) As DataTable
 
-        Dim dat_domingoAnterior As Date
+        Dim dat_lunesSiguiente As Date
         Dim dtt As New DataTable
         Dim dtr As DataRow
         Dim str_fecha, str_fechaArriba, str_filtro As String
@@ -137,16 +137,16 @@ Public Class controles_visitas
             ' DayOfWeek counts from Sunday as 0, so a Wednesday moves forward 5 days and a Sunday
             ' moves forward 8. Either way the result is the Monday after the start date's week,
             ' and it keeps the original time of day.
-            dat_domingoAnterior = p_dat_principal.AddDays(7 - (p_dat_principal.DayOfWeek) + 1)
+            dat_lunesSiguiente = p_dat_principal.AddDays(7 - (p_dat_principal.DayOfWeek) + 1)
             If i = 0 Then
                 ' Only the date part is formatted, so this one-hour shift changes the label only
                 ' when the anchor's time is 23:00 or later.
-                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i), 1).ToString + " 00:00"
+                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i), 1).ToString + " 00:00"
             Else
-                str_fecha = f_dat_fecha(dat_domingoAnterior, (0 - i)).ToString + " 00:00"
+                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i)).ToString + " 00:00"
             End If
 
-            str_fechaArriba = f_dat_fecha(dat_domingoAnterior, (0 - i) - 1) + " 00:00"
+            str_fechaArriba = f_str_fecha(dat_lunesSiguiente, (0 - i) - 1) + " 00:00"
 
             ' The label is fixed-width, "MM/dd/yyyy 00:00 - MM/dd/yyyy 00:00": the upper date sits
             ' at offsets 0-15 and the lower date starts at offset 19. The substring offsets used
@@ -185,7 +185,7 @@ Public Class controles_visitas
         dtt.Columns.Add(p_str_columna)
         dtt.Columns.Add("cantidad")
         dtt.Columns.Add("filtro")
-        Dim int As Integer = 0
+        Dim int_posicion As Integer = 0
         Dim ter_tercero As capadatos.samm_datos.ter_tercero
 
         For Each dr As DataRow In p_dtt.Rows
@@ -198,10 +198,10 @@ Public Class controles_visitas
             ' Counts come from the full search result, while the distinct query only supplies
             ' which ids to list.
             dtr("cantidad") = p_dtv.ToTable.Select(p_str_columna & "=" & dr(p_str_columna)).Length
-            ' int advances even for skipped rows. Out-of-range positions append, so the order of
+            ' int_posicion advances even for skipped rows. Out-of-range positions append, so the order of
             ' the distinct query is kept.
-            If dtr("cantidad") > 0 Then dtt.Rows.InsertAt(dtr, int)
-            int += 1
+            If dtr("cantidad") > 0 Then dtt.Rows.InsertAt(dtr, int_posicion)
+            int_posicion += 1
         Next
 
         Return dtt
@@ -215,7 +215,7 @@ Public Class controles_visitas
         dtt.Columns.Add(p_str_columna)
         dtt.Columns.Add("cantidad")
         dtt.Columns.Add("filtro")
-        Dim int As Integer = 0
+        Dim int_posicion As Integer = 0
         Dim gen_zona As capadatos.samm_datos.gen_zona
 
         For Each dr As DataRow In p_dtt.Rows
@@ -224,8 +224,8 @@ Public Class controles_visitas
             dtr(p_str_columna) = gen_zona.a_str_zona
             dtr("filtro") = gen_zona.a_int_id & "&f=" & Format(p_dtv.ToTable.Rows(0)("fecha_ff"), "yyyyMMdd HH:mm")
             dtr("cantidad") = p_dtv.ToTable.Select(p_str_columna & "=" & dr(p_str_columna)).Length
-            If dtr("cantidad") > 0 Then dtt.Rows.InsertAt(dtr, int)
-            int += 1
+            If dtr("cantidad") > 0 Then dtt.Rows.InsertAt(dtr, int_posicion)
+            int_posicion += 1
         Next
 
         Return dtt

@@ -21,7 +21,7 @@ Partial Public Class controles_paginaInicio_apariencia
         End Get
     End Property
 #End Region
-#Region "Enums Públicos"
+#Region "Propiedades"
 	''' <summary>
 	''' Backed by ViewState. It reads False until s_validarHome sets it.
 	''' </summary>
@@ -485,7 +485,7 @@ Partial Public Class controles_paginaInicio_apariencia
         lbl_tituloContrato.Text = f_str_textoDesdeArchivoRecurso("res_metadata", "cnt_contrato_contrato")
         lbl_documentoOt.Text = f_str_textoDesdeArchivoRecurso("res_tituloPagina", "forms_doc_documento_ot")
 
-        s_llenarCBLCamposTenico(cbl_campoTecnico)
+        s_llenarCBLCamposTecnico(cbl_campoTecnico)
         s_llenarCBLCampoProgramacion()
         s_llenarCBLtipoprogramacion()
 
@@ -758,7 +758,7 @@ Partial Public Class controles_paginaInicio_apariencia
 	''' Stored preferences hold the item values, not their positions. The values follow 1, 3, 2, 4,
 	''' 5 in display order, so values must stay as they are when items are reordered.
 	''' </summary>
-	Private Sub s_llenarCBLCamposTenico(ByVal cbl As System.Web.UI.WebControls.CheckBoxList)
+	Private Sub s_llenarCBLCamposTecnico(ByVal cbl As System.Web.UI.WebControls.CheckBoxList)
 
         With cbl
             If .Items.Count = 0 Then

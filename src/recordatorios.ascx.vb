@@ -45,12 +45,12 @@ Partial Class controles_paginaInicio_recordatorios
         End Set
     End Property
 
-    Private Property m_int_tabSeleccionado() As Boolean
+    Private Property m_bol_vencidaSeleccionada() As Boolean
         Get
-            Return CType(ViewState("m_int_tabSeleccionado"), Boolean)
+            Return CType(ViewState("m_bol_vencidaSeleccionada"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            ViewState("m_int_tabSeleccionado") = value
+            ViewState("m_bol_vencidaSeleccionada") = value
         End Set
     End Property
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -219,7 +219,7 @@ Partial Class controles_paginaInicio_recordatorios
 
         tbp.a_str_tabActivo = lLinkBoton.ID.Substring(4, lLinkBoton.ID.Length - 4)
 
-        If m_int_tabSeleccionado Then
+        If m_bol_vencidaSeleccionada Then
             s_seleccionTab(lLinkBoton.CommandArgument)
         Else
             s_seleccionTab(lLinkBotonProxima.CommandArgument)
@@ -232,10 +232,10 @@ Partial Class controles_paginaInicio_recordatorios
 
         Dim lbol_proxima As Boolean = False
         If tbp.a_str_tabActivo = "vencida|1" Then
-            m_int_tabSeleccionado = True
+            m_bol_vencidaSeleccionada = True
             lbol_proxima = False
         Else
-            m_int_tabSeleccionado = False
+            m_bol_vencidaSeleccionada = False
             lbol_proxima = True
         End If
 
@@ -245,7 +245,7 @@ Partial Class controles_paginaInicio_recordatorios
 
     End Sub
 
-    Public Function f_dtt_buscar(ByVal p_bol_tab As Boolean, ByVal p_str_campo As String) As DataTable
+    Public Function f_dtt_buscar(ByVal p_bol_proxima As Boolean, ByVal p_str_campo As String) As DataTable
         Dim ldtt_buscar As New DataTable
         Dim li_fila As Integer
         Dim ldtt_original As DataTable
@@ -256,7 +256,7 @@ Partial Class controles_paginaInicio_recordatorios
 
         Dim ls_filtro As String
         ls_filtro = f_str_filtro(grd_buscar)
-        ldtt_original = samm_datos.doc_documentoComentario.f_dtt_recordatorios(Not p_bol_tab, "id_documento in " & _
+        ldtt_original = samm_datos.doc_documentoComentario.f_dtt_recordatorios(Not p_bol_proxima, "id_documento in " & _
                             "(select id from view_doc_documento where " & ls_filtro & " and " & "id_usuario=" & web.f_int_usuarioActual & ")")
 
         Dim ldtt_columna As DataTable

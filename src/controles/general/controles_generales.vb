@@ -237,10 +237,10 @@ Namespace Global.samm_controles
         ''' <summary>On a postback the shown control is made again, so its own events run.</summary>
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado = m_str_clave Then s_cargarControl()
+            If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado = m_str_clave Then f_ctl_cargarControl()
         End Sub
 
-        Private Function s_cargarControl() As Control
+        Private Function f_ctl_cargarControl() As Control
             m_plh_contenido.Controls.Clear()
             Dim ctl As Control = Page.LoadControl("~/controles/" & a_str_control.TrimStart("/"c))
             ctl.ID = "ctl_contenido"
@@ -256,7 +256,7 @@ Namespace Global.samm_controles
         Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
             If a_bol_visible AndAlso a_str_control <> "" AndAlso m_str_cargado <> m_str_clave Then
                 m_str_cargado = m_str_clave
-                CType(s_cargarControl(), samm_componentes.Componente).s_establecerParametro(a_str_parametro)
+                CType(f_ctl_cargarControl(), samm_componentes.Componente).s_establecerParametro(a_str_parametro)
             End If
             If Not a_bol_visible Then m_str_cargado = Nothing
             If a_bol_mostrarSAMM Then CssClass = "popup popupSAMM"
