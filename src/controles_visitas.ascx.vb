@@ -1,7 +1,6 @@
 Imports samm_componentes.s_funciones
 
 Imports capadatos.samm_datos
-Imports testing.s_pruebaUnitaria
 Imports samm_controles
 Imports samm_web.web
 Imports samm_controles.controles_general_fechaAvanzada
@@ -40,17 +39,17 @@ Public Class controles_visitas
 
         s_enlazarBus()
         ' The default range runs from one month back to three months ahead.
-        CType(fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada = Today.AddMonths(-1)
+        fec_buscarDesde.FechaSeleccionada = Today.AddMonths(-1)
         fec_buscarDesde.a_str_prefijo = "ff"
         fec_buscarHasta.a_str_prefijo = "ff"
-        CType(fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada = Today.AddMonths(3)
+        fec_buscarHasta.FechaSeleccionada = Today.AddMonths(3)
 
     End Sub
     Public Sub s_enlazarBus()
 
         ' The table must be set before s_enlazar loads each search control.
-        CType(bus_tipocontrato, controles_busquedaAvanzada).a_str_tabla = "cnt_tipoContrato"
-        CType(bus_tercero, controles_busquedaAvanzada).a_str_tabla = "ter_tercero"
+        bus_tipocontrato.a_str_tabla = "cnt_tipoContrato"
+        bus_tercero.a_str_tabla = "ter_tercero"
         bus_tipocontrato.s_enlazar()
         bus_tercero.s_enlazar()
 
@@ -141,9 +140,9 @@ Public Class controles_visitas
             If i = 0 Then
                 ' Only the date part is formatted, so this one-hour shift changes the label only
                 ' when the anchor's time is 23:00 or later.
-                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i), 1).ToString + " 00:00"
+                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i), 1) + " 00:00"
             Else
-                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i)).ToString + " 00:00"
+                str_fecha = f_str_fecha(dat_lunesSiguiente, (0 - i)) + " 00:00"
             End If
 
             str_fechaArriba = f_str_fecha(dat_lunesSiguiente, (0 - i) - 1) + " 00:00"
@@ -304,11 +303,11 @@ Public Class controles_visitas
         End If
 
         ' Dates not after the minimum in this check count as no bound.
-        If CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Fechas.f_str_fechaBD_hora(CType(Me.fec_buscarDesde, controles_general_fechaAvanzada).FechaSeleccionada)
+        If Me.fec_buscarDesde.FechaSeleccionada > #1/1/1900# Then
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff>=" + Fechas.f_str_fechaBD_hora(Me.fec_buscarDesde.FechaSeleccionada)
         End If
-        If CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada > #1/1/1900# Then
-            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Fechas.f_str_fechaBD_hora(CType(Me.fec_buscarHasta, controles_general_fechaAvanzada).FechaSeleccionada)
+        If Me.fec_buscarHasta.FechaSeleccionada > #1/1/1900# Then
+            str_filtroBusqueda = str_filtroBusqueda + " and fecha_ff<=" + Fechas.f_str_fechaBD_hora(Me.fec_buscarHasta.FechaSeleccionada)
         End If
 
         dtt_temp = cnt_visitaFija.f_dttcnt_visitaFijas("[id_documento.ot]=0 " + p_str_filtroTab + str_filtroBusqueda, "", _

@@ -98,9 +98,7 @@ Partial Class controles_paginaInicio_inc_grafica
     '########funcion que crea los graficos.
     '########Recibe: datatable ordenado descendente, un campo de referencia para los id.
     Private Sub s_cargarGraficos(ByVal p_dtt_datos As Data.DataTable, ByVal p_str_campo As String)
-        Dim lint_km As Integer
         Dim lstr_textarray As String = ""
-        lint_km = 1
         lstr_textarray = f_str_crearArray(p_dtt_datos)
         If lstr_textarray <> "" Then
             ' Only the trailing comma is removed; an empty table gives "" and no chart script is

@@ -253,7 +253,6 @@ Partial Public Class controles_paginaInicio_apariencia
     Public Sub s_inicializarControles()
 
         Dim t_str_sql As String
-        Dim a_int_usuario As Integer
         Dim a_bol_presupuestos As Boolean = False
         Dim a_bol_pedidos As Boolean = False
         Dim a_bol_ordenes As Boolean = False
@@ -342,7 +341,6 @@ Partial Public Class controles_paginaInicio_apariencia
         t_str_sql = "active = 1 and id in (SELECT id_subtipoDocumento from seg_perfil_subtipoDocumento WHERE active=1 and id_perfil = " & f_str_rolActual() & ")"
 
         t_dttdoc_tipoDocumento = doc_subtipoDocumento.f_dttdoc_subtipoDocumentos(t_str_sql, "", "", f_str_empresaActual())
-        a_int_usuario = f_str_rolActual()
         ' A flag becomes true when the role has at least one active subtype of that document type.
         ' The filters below then restrict each lookup to those subtypes. Otherwise, every subtype
         ' of the type is listed.
@@ -474,9 +472,9 @@ Partial Public Class controles_paginaInicio_apariencia
         drd_Reportetecnico.Items.Add(Replace(enu_tabsReporte.Otros_Gastos.ToString, "_", " "))
         drd_Reportetecnico.Items.Add(Replace(enu_tabsReporte.Compras.ToString, "_", " "))
         drd_Reportetecnico.Items.Add(Replace(enu_tabsReporte.Cantidades.ToString, "_", " "))
-        ' The label is the name of enum value 6 with underscores shown as spaces, followed by the
+        ' The label is the name of Nuevo_Reporte with underscores shown as spaces, followed by the
         ' resource text in parentheses.
-        chbIngresarNuevoReporte.Text = Replace(CType(6, enu_tabsReporte).ToString, "_", " ") & "(" & f_str_textoDesdeArchivoRecurso("res_etiquetas", "noReportadoTodas") & ")"
+        chbIngresarNuevoReporte.Text = Replace(enu_tabsReporte.Nuevo_Reporte.ToString, "_", " ") & "(" & f_str_textoDesdeArchivoRecurso("res_etiquetas", "noReportadoTodas") & ")"
 
         lbl_homeTecnico.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "tecnicos")
         lbl_exportarpdf.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas", "descargarpdf")
@@ -589,9 +587,7 @@ Partial Public Class controles_paginaInicio_apariencia
 
 		Dim i_int_cantidadCri As Integer
 		Dim t_str_temp As String
-		Dim t_arr_temp() As String
 		Dim t_str_valor As String
-		Dim a_int_selechbOpcionescalendario As Integer
 		If f_str_leerPreferencia(enu_preferencias.bus_autofoco.ToString) <> "" Then
 			chbAutoFoco.Checked = f_str_leerPreferencia(enu_preferencias.bus_autofoco.ToString)
 		End If
@@ -628,14 +624,12 @@ Partial Public Class controles_paginaInicio_apariencia
 				Case Else
 			End Select
 
-			a_int_selechbOpcionescalendario = 0
 			' The first "_" segment is split on "|". The trailing empty token matches no item and
 			' is skipped.
 			For Each t_str_valor In f_str_leerPreferencia(enu_preferencias.bus_estado.ToString).Split("_")(0).Split("|")
 				If chbOpcionescalendario.Items.FindByValue(t_str_valor) IsNot Nothing Then
 					chbOpcionescalendario.Items.FindByValue(t_str_valor).Selected = True
 				End If
-				a_int_selechbOpcionescalendario += 1
 			Next
 		Else
 			' Only when no calendar layout is saved does the list's Enabled state follow the
@@ -652,7 +646,6 @@ Partial Public Class controles_paginaInicio_apariencia
 			Loop
 		End If
 		'Carga el grupo de opciones del cronograma
-		a_int_selechbOpcionescalendario = 0
 		chb_cronograma.ClearSelection()
 		' Cronograma fields are "|"-separated. An empty preference yields one empty token, which
 		' selects nothing.
@@ -660,7 +653,6 @@ Partial Public Class controles_paginaInicio_apariencia
 			If chb_cronograma.Items.FindByValue(t_str_valor) IsNot Nothing Then
 				chb_cronograma.Items.FindByValue(t_str_valor).Selected = True
 			End If
-			a_int_selechbOpcionescalendario += 1
 		Next
 
 		' A non-numeric stored id is skipped rather than letting Integer.Parse throw.

@@ -247,21 +247,13 @@ Partial Class controles_paginaInicio_recordatorios
 
     Public Function f_dtt_buscar(ByVal p_bol_proxima As Boolean, ByVal p_str_campo As String) As DataTable
         Dim ldtt_buscar As New DataTable
-        Dim li_fila As Integer
         Dim ldtt_original As DataTable
-        li_fila = p_str_campo.Split("|")(1)
-
-        Dim ls_campo As String
-        ls_campo = p_str_campo.Split("|")(0)
-
         Dim ls_filtro As String
         ls_filtro = f_str_filtro(grd_buscar)
         ldtt_original = samm_datos.doc_documentoComentario.f_dtt_recordatorios(Not p_bol_proxima, "id_documento in " & _
                             "(select id from view_doc_documento where " & ls_filtro & " and " & "id_usuario=" & web.f_int_usuarioActual & ")")
 
-        Dim ldtt_columna As DataTable
         Dim ldtr_fila As DataRow
-        ldtt_columna = New DataTable
         Dim li_total As Integer = 0
         Dim ldtc_columna As DataColumn
         Dim llbl_titulo As Label = Nothing
@@ -305,9 +297,9 @@ Partial Class controles_paginaInicio_recordatorios
         If ldtt_tipoatributo.Rows.Count > 0 Then
             Dim li_tipoAtributo As Integer
             li_tipoAtributo = CType(ldtt_tipoatributo.Rows(0)("id_tipoAtributo"), Integer)
-            If li_tipoAtributo = 3 Then
+            If li_tipoAtributo = enu_tipoAtributo.Fecha Then
                 Return 5
-            ElseIf li_tipoAtributo = 4 Or li_tipoAtributo = 5 Then
+            ElseIf li_tipoAtributo = enu_tipoAtributo.Opcion Or li_tipoAtributo = enu_tipoAtributo.OpcionAdicional Then
                 Return 3
             Else
                 Return li_tipoAtributo

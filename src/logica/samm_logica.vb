@@ -2,7 +2,6 @@ Namespace Global.samm_logica
 
     ''' <summary>Names under which the user's preferences are stored.</summary>
     Public Enum enu_preferencias
-        CantidadMuestras
         bus_autofoco
         bus_campos
         bus_columnaGrilla
