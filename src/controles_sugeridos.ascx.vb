@@ -162,7 +162,6 @@ Partial Public Class controles_sugeridos
     ''' <returns>Retorna en un DataTable los tipos de documento con la cantidad de pendientes</returns>
     ''' <remarks></remarks>
     Public Function f_dtt_buscar(p_str_filtroTab As String) As DataTable
-        '-----
         Dim dtt_busqueda As DataTable
         Dim dtr_busqueda As DataRow ' datarow para la conculta
 
